@@ -97,7 +97,7 @@ Public Class FormCopy
         ' children.
         Try
             If node_ Is Nothing Then
-                For Each dir In dirInfo.GetDirectories()
+                For Each dir As DirectoryInfo In dirInfo.GetDirectories()
                     LoadTrees(dir.FullName, node, fsource)
                 Next
             Else
@@ -447,7 +447,7 @@ Public Class FormCopy
                     ' separator.
                     Dim dirInfo As New DirectoryInfo(eNode.FullPath)
 
-                    For Each dir In dirInfo.GetDirectories()
+                    For Each dir As DirectoryInfo In dirInfo.GetDirectories()
                         LoadTrees(dir.FullName, eNode, fsource)
                     Next
 

@@ -1,0 +1,3 @@
+Public Class FormModifyFileName
+
+End Class

@@ -344,7 +344,7 @@ Public Class FormCopy
                     End If
                 End If
             Else
-                ToFilename = tvTo.SelectedNode.Parent.Tag + "\" + tvFrom.SelectedNode.Text & selectedFile.Extension
+                ToFilename = tvTo.SelectedNode.Parent.Tag + "\" + userFileTo & If(userFileTo.LastIndexOf(selectedFile.Extension) = -1, selectedFile.Extension, "")
             End If
         End If
 

@@ -7,6 +7,14 @@
 Friend Module Ui
 
     ''' <summary>
+    ''' Opens Mono's X display before any form is made: made first by a form off the main thread,
+    ''' it sometimes fails for the whole run. Each test calls into this module before it makes a form.
+    ''' </summary>
+    Sub New()
+        GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetMethod("GetInstance").Invoke(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
     ''' Runs action while a timer answers each modal box: a message box with reply, the name
     ''' dialog with name and its OK button (Cancel when name is Nothing). Returns what the message
     ''' boxes said and, for the name dialog, the proposed name and whether it was selected.

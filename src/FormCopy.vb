@@ -273,8 +273,8 @@ Public Class FormCopy
                     End If
                 End If
 
-                ' A name with no dot gets the source extension, so "Report" becomes "Report.docx".
-                If newFileName.LastIndexOf(".") = -1 Then
+                ' A name without the source extension gets it, so "Report" becomes "Report.docx".
+                If newFileName.LastIndexOf(fromFileInfo.Extension) = -1 Then
                     toFileName = newFileName & fromFileInfo.Extension
                 Else
                     toFileName = newFileName

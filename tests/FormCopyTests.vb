@@ -170,17 +170,19 @@ Public Class FormCopyTests
 
     <Fact>
     Public Sub AnExistingTargetIsKeptOnNoAndOverwrittenOnYesAndCancelOrNoNameCopiesNothing()
-        Dim client As String = NewFolder("two.docx")
+        Dim client As String = NewFolder("two.docx", "two.v2.docx")
         Dim target As String = Path.Combine(client, "two.docx")
         File.WriteAllText(target, "old")
         Using form As FormCopy = OpenCopy(NewFolder("two.docx"), client)
             Assert.Contains("Copy Cancelled", Copy(form, "two.docx", "two", DialogResult.No))
             Assert.Equal("old", File.ReadAllText(target))
+            Assert.Contains("Copy Cancelled", Copy(form, "two.docx", "two.v2", DialogResult.No))
+            Assert.Equal("two.v2.docx", File.ReadAllText(Path.Combine(client, "two.v2.docx")))
             Assert.Contains("File Copy Complete!", Copy(form, "two.docx", "two", DialogResult.Yes))
             Assert.Equal("two.docx", File.ReadAllText(target))
             Assert.Contains("Copy Cancelled", Copy(form, "two.docx", Nothing))
             Assert.Contains("Copy Cancelled", Copy(form, "two.docx", ""))
-            Assert.Equal({target}, Directory.GetFiles(client))
+            Assert.Equal({target, Path.Combine(client, "two.v2.docx")}, Directory.GetFiles(client).OrderBy(Function(f) f))
         End Using
     End Sub
 

@@ -46,7 +46,7 @@ Public Class FormCopy
             ' message box.
             Dim logTask As New EventLog
             logTask.Source = "Application"
-            Dim ErrMsg As String = String.Format("Exception: {0} \\n\\nStack: {1}", ex.Message, ex.StackTrace)
+            Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
             logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
 
             MessageBox.Show(String.Format("An Error has Occurred: {0}", ex.Message), "Error: Form Copy", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -297,7 +297,7 @@ Public Class FormCopy
         Catch ex As Exception
             Dim logTask As New EventLog
             logTask.Source = "Application"
-            Dim ErrMsg As String = String.Format("Exception: {0} \\n\\nStack: {1}", ex.Message, ex.StackTrace)
+            Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
             logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
 
             MessageBox.Show(String.Format("An Error has Occurred: {0}", ex.Message), "Copy Master Documents", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -380,7 +380,7 @@ Public Class FormCopy
         Catch ex As Exception
             Dim logTask As New EventLog
             logTask.Source = "Application"
-            Dim ErrMsg As String = String.Format("Exception: {0} \\n\\nStack: {1}", ex.Message, ex.StackTrace)
+            Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
             logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
         End Try
     End Sub
@@ -396,7 +396,7 @@ Public Class FormCopy
         Catch ex As Exception
             Dim logTask As New EventLog
             logTask.Source = "Application"
-            Dim ErrMsg As String = String.Format("Exception: {0} \\n\\nStack: {1}", ex.Message, ex.StackTrace)
+            Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
             logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
         End Try
     End Sub

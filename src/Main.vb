@@ -4,6 +4,8 @@ Public Class Main
 
   Private m_columnSorter As ListViewColumnSorter
   Private m_lastPath As String = ""
+  'file types that Windows runs as programs or scripts when they are opened
+  Private m_programExtensions() As String = {".exe", ".com", ".bat", ".cmd", ".vbs", ".vbe", ".js", ".jse", ".wsf", ".wsh", ".msc", ".cpl", ".scr", ".pif", ".lnk", ".hta", ".msi"}
 
   Public Sub New()
 
@@ -67,7 +69,12 @@ Public Class Main
       If (file IsNot Nothing) Then
 
         file = file.Replace("||", "&")
-        OpenFile(New System.IO.FileInfo(file))
+        'a link may open a document, not start a program
+        If m_programExtensions.Contains(New System.IO.FileInfo(file).Extension.ToLower()) Then
+          MsgBox("A program cannot be opened from a link.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Error")
+        Else
+          OpenFile(New System.IO.FileInfo(file))
+        End If
 
         'close this form
         Me.Close()

@@ -94,7 +94,7 @@ Public Class MainTests
     End Sub
 
     <Fact>
-    Public Sub DoubleClickOpensTheListedFile()
+    Public Sub DoubleClickOpensTheListedFileAndALinkOpensNoProgram()
         Dim folder As String = NewFolder("a.txt")
         Using form As Main = Browse(folder), output As New StringWriter()
             Dim console As TextWriter = System.Console.Out
@@ -107,6 +107,16 @@ Public Class MainTests
             End Try
             Assert.Equal(Path.Combine(folder, "a.txt"), output.ToString().Trim())
         End Using
+        ' A link naming a program is refused, not started: Main_Load reads it as the start's argument.
+        Dim arguments As FieldInfo = GetType(ApplicationServices.ConsoleApplicationBase).GetField("arguments", BindingFlags.NonPublic Or BindingFlags.Instance)
+        arguments.SetValue(Global.BRABEVIO.FileExplorer.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)({"cimsfe://?File=" & Path.Combine(folder, "setup.EXE")}))
+        Try
+            Using form As New Main()
+                Assert.Contains("A program cannot be opened from a link.", Answer(AddressOf form.Show))
+            End Using
+        Finally
+            arguments.SetValue(Global.BRABEVIO.FileExplorer.My.MyProject.Application, Nothing)
+        End Try
     End Sub
 
     <Fact>

@@ -387,6 +387,7 @@ Public Class Main
     myProcess.StartInfo.WorkingDirectory = file.Directory.FullName
     myProcess.StartInfo.FileName = file.Name
     myProcess.Start()
+    myProcess.Dispose()
 
   End Sub
 

@@ -168,8 +168,8 @@ Public Class FormCopy
 
             Dim settings As NameValueCollection = ConfigurationManager.AppSettings()
 
-            If tvFrom.SelectedNode IsNot Nothing AndAlso TypeOf (tvFrom.SelectedNode.Tag()) Is FileInfo Then
-                fromFileInfo = DirectCast(tvFrom.SelectedNode.Tag(), FileInfo)
+            If tvFrom.SelectedNode IsNot Nothing AndAlso TypeOf tvFrom.SelectedNode.Tag Is FileInfo Then
+                fromFileInfo = DirectCast(tvFrom.SelectedNode.Tag, FileInfo)
             Else
                 MessageBox.Show("Please Select a File to Copy.")
                 tvFrom.Focus()
@@ -182,7 +182,7 @@ Public Class FormCopy
                 Exit Sub
             End If
 
-            If Not CType(tvFrom.SelectedNode.Tag(), FileInfo).Exists Then
+            If Not fromFileInfo.Exists Then
                 MessageBox.Show("Please Select a File to Copy.")
                 tvFrom.Focus()
                 Exit Sub
@@ -206,11 +206,11 @@ Public Class FormCopy
 
             fromFileName = fileNameFrom
 
-            Dim modifyDocumentNameMode As String = settings.[Get]("modifyDocumentNameMode")
-            Dim modifyDocumentNameType As String = settings.[Get]("modifyDocumentNameType")
-            Dim modifyDocumentNameValue As String = settings.[Get]("modifyDocumentNameValue")
-            Dim modifyDocumentNameSeparator As String = settings.[Get]("modifyDocumentNameSeparator")
-            Dim modifyDocumentNameSelect As String = settings.[Get]("modifyDocumentNameSelect")
+            Dim modifyDocumentNameMode As String = settings.Get("modifyDocumentNameMode")
+            Dim modifyDocumentNameType As String = settings.Get("modifyDocumentNameType")
+            Dim modifyDocumentNameValue As String = settings.Get("modifyDocumentNameValue")
+            Dim modifyDocumentNameSeparator As String = settings.Get("modifyDocumentNameSeparator")
+            Dim modifyDocumentNameSelect As String = settings.Get("modifyDocumentNameSelect")
 
             ' A date value is a format string for Today.ToString, e.g. "yyyyMMdd" with separator
             ' "_" gives eight digits, "_", then the name. Unknown mode or type values leave the
@@ -219,14 +219,14 @@ Public Class FormCopy
                 Case "prefix"
                     Select Case modifyDocumentNameType
                         Case "date"
-                            fromFileName = Today.ToString((modifyDocumentNameValue)) & modifyDocumentNameSeparator & fileNameFrom
+                            fromFileName = Today.ToString(modifyDocumentNameValue) & modifyDocumentNameSeparator & fileNameFrom
                         Case "string"
                             fromFileName = modifyDocumentNameValue & modifyDocumentNameSeparator & fileNameFrom
                     End Select
                 Case "postfix"
                     Select Case modifyDocumentNameType
                         Case "date"
-                            fromFileName = fileNameFrom & modifyDocumentNameSeparator & Today.ToString((modifyDocumentNameValue))
+                            fromFileName = fileNameFrom & modifyDocumentNameSeparator & Today.ToString(modifyDocumentNameValue)
                         Case "string"
                             fromFileName = fileNameFrom & modifyDocumentNameSeparator & modifyDocumentNameValue
                     End Select

@@ -102,7 +102,7 @@ Public Class FormCopy
                 Next
             Else
                 If dirInfo.GetDirectories().Count > 0 Or dirInfo.GetFiles().Count > 0 Then
-                    Dim fakenode As TreeNode = node.Nodes.Add("FAKE", "")
+                    node.Nodes.Add("FAKE", "")
                 End If
             End If
         Catch ex As Exception
@@ -156,12 +156,9 @@ Public Class FormCopy
     Private Sub btnFromleft_Click(sender As Object, e As EventArgs) Handles btnFromleft.Click
         Try
             Dim fromFileInfo As FileInfo = Nothing
-            Dim hasError As Boolean = False
             Dim fileNameFrom As String = Nothing
             Dim fromFileName As String = Nothing
             Dim toFileName As String = Nothing
-            Dim userFileTo As String = Nothing
-            Dim fromTargetPath As String = Nothing
             Dim toTargetPath As String = Nothing
             Dim newFileName As String = Nothing
 
@@ -309,14 +306,11 @@ Public Class FormCopy
     ''' modal, so the selection cannot change in between.
     ''' </summary>
     Private Sub actualcopying(selectedFile As FileInfo, userFileTo As String)
-        Dim fromFileInfo As String = Nothing
-        Dim toFileInfo As String = Nothing
         Dim toTargetPath As String = Nothing
         Dim fromTargetPath As String = Nothing
         Dim ToFilename As String = Nothing
 
-        fromFileInfo = DirectCast(tvFrom.SelectedNode.Tag, FileInfo).FullName
-        fromTargetPath = fromFileInfo
+        fromTargetPath = DirectCast(tvFrom.SelectedNode.Tag, FileInfo).FullName
 
         If tvTo.SelectedNode Is Nothing Then
             toTargetPath = txtTo.Text

@@ -21,7 +21,7 @@ Public Class Main
 
   Private Function GetQueryStringParameters() As Specialized.NameValueCollection
 
-    Dim nameValueCollection As New Specialized.NameValueCollection
+    Dim nameValueCollection As Specialized.NameValueCollection
     If (System.Deployment.Application.ApplicationDeployment.IsNetworkDeployed) Then
 
       'publish mode
@@ -49,9 +49,7 @@ Public Class Main
     Try
 
       ' Get Parameters from URL
-      Dim nameValueCollection As New Specialized.NameValueCollection
-
-      nameValueCollection = GetQueryStringParameters()
+      Dim nameValueCollection As Specialized.NameValueCollection = GetQueryStringParameters()
 
       Dim folder As String = System.Web.HttpUtility.UrlDecode(nameValueCollection("Folder"))
       Dim file As String = nameValueCollection("File")
@@ -185,7 +183,7 @@ Public Class Main
       Else
         'only expand if there is a subdirectory
         If diPath.GetDirectories.Count > 0 Then
-          Dim fakeNode As TreeNode = nodePath.Nodes.Add("FAKE", "")
+          nodePath.Nodes.Add("FAKE", "")
         End If
       End If
 

@@ -44,10 +44,10 @@ Public Class FormCopy
         Catch ex As Exception
             ' Errors go to the Windows event log under the "Application" source, as well as to a
             ' message box.
-            Dim logTask As New EventLog
-            logTask.Source = "Application"
+            Dim eventLogger As New EventLog
+            eventLogger.Source = "Application"
             Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
-            logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
+            eventLogger.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
 
             MessageBox.Show(String.Format("An Error has Occurred: {0}", ex.Message), "Error: Form Copy", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -58,7 +58,7 @@ Public Class FormCopy
     ''' its files are listed and its subfolders are added one level deep. Otherwise the folder is
     ''' not walked further and only gets a "FAKE" child to show the expand arrow.
     ''' </summary>
-    Private Sub LoadTrees(path_ As String, ByRef node_ As TreeNode, ByRef fsource As TreeView)
+    Private Sub LoadTrees(path_ As String, ByRef node_ As TreeNode, ByRef tree_ As TreeView)
         Dim dirInfo As New DirectoryInfo(path_)
         Dim node As New TreeNode(dirInfo.Name)
         node.Tag = dirInfo.FullName
@@ -69,7 +69,7 @@ Public Class FormCopy
             node.ImageIndex = 4
             node.SelectedImageIndex = 4
 
-            fsource.Nodes.Add(node)
+            tree_.Nodes.Add(node)
         Else
             Try
                 MessageBox.Show(String.Format("GetFilesLength: {0}", dirInfo.GetFiles().Length), "Copy Master Documents", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -98,7 +98,7 @@ Public Class FormCopy
         Try
             If node_ Is Nothing Then
                 For Each dir As DirectoryInfo In dirInfo.GetDirectories()
-                    LoadTrees(dir.FullName, node, fsource)
+                    LoadTrees(dir.FullName, node, tree_)
                 Next
             Else
                 If dirInfo.GetDirectories().Count > 0 Or dirInfo.GetFiles().Count > 0 Then
@@ -157,7 +157,7 @@ Public Class FormCopy
         Try
             Dim fromFileInfo As FileInfo = Nothing
             Dim fileNameFrom As String = Nothing
-            Dim fromFileName As String = Nothing
+            Dim proposedFileName As String = Nothing
             Dim toFileName As String = Nothing
             Dim toTargetPath As String = Nothing
             Dim newFileName As String = Nothing
@@ -201,7 +201,7 @@ Public Class FormCopy
                 End If
             End If
 
-            fromFileName = fileNameFrom
+            proposedFileName = fileNameFrom
 
             Dim modifyDocumentNameMode As String = settings.Get("modifyDocumentNameMode")
             Dim modifyDocumentNameType As String = settings.Get("modifyDocumentNameType")
@@ -216,16 +216,16 @@ Public Class FormCopy
                 Case "prefix"
                     Select Case modifyDocumentNameType
                         Case "date"
-                            fromFileName = Today.ToString(modifyDocumentNameValue) & modifyDocumentNameSeparator & fileNameFrom
+                            proposedFileName = Today.ToString(modifyDocumentNameValue) & modifyDocumentNameSeparator & fileNameFrom
                         Case "string"
-                            fromFileName = modifyDocumentNameValue & modifyDocumentNameSeparator & fileNameFrom
+                            proposedFileName = modifyDocumentNameValue & modifyDocumentNameSeparator & fileNameFrom
                     End Select
                 Case "postfix"
                     Select Case modifyDocumentNameType
                         Case "date"
-                            fromFileName = fileNameFrom & modifyDocumentNameSeparator & Today.ToString(modifyDocumentNameValue)
+                            proposedFileName = fileNameFrom & modifyDocumentNameSeparator & Today.ToString(modifyDocumentNameValue)
                         Case "string"
-                            fromFileName = fileNameFrom & modifyDocumentNameSeparator & modifyDocumentNameValue
+                            proposedFileName = fileNameFrom & modifyDocumentNameSeparator & modifyDocumentNameValue
                     End Select
             End Select
 
@@ -233,12 +233,12 @@ Public Class FormCopy
 
             frmModify.lblPrompt.Text = "Copy '" & fileNameFrom & "' to :"
 
-            frmModify.txtCopyTo.Text = fromFileName
+            frmModify.txtCopyTo.Text = proposedFileName
 
             ' Only the exact value "FALSE" puts the caret at the end. Any other value, or a
             ' missing one, selects the whole proposed name.
             If modifyDocumentNameSelect = "FALSE" Then
-                frmModify.txtCopyTo.SelectionStart = fromFileName.Length
+                frmModify.txtCopyTo.SelectionStart = proposedFileName.Length
             Else
                 frmModify.txtCopyTo.SelectAll()
             End If
@@ -280,11 +280,11 @@ Public Class FormCopy
                 ' This check only picks whether to ask. actualcopying builds its own target name
                 ' from newFileName, so the two naming rules must be changed together.
                 If File.Exists(toTargetPath & "\" & toFileName) Then
-                    Dim d As MsgBoxResult = MsgBox("A File Named " & newFileName & " Already Exists! Do You Still Want To Continue...", MsgBoxStyle.YesNo)
-                    If d = vbNo Then
+                    Dim answer As MsgBoxResult = MsgBox("A File Named " & newFileName & " Already Exists! Do You Still Want To Continue...", MsgBoxStyle.YesNo)
+                    If answer = vbNo Then
                         MsgBox("Copy Cancelled")
                     End If
-                    If d = vbYes Then
+                    If answer = vbYes Then
                         actualcopying(fromFileInfo, newFileName)
                     End If
                 Else
@@ -292,10 +292,10 @@ Public Class FormCopy
                 End If
             End If
         Catch ex As Exception
-            Dim logTask As New EventLog
-            logTask.Source = "Application"
+            Dim eventLogger As New EventLog
+            eventLogger.Source = "Application"
             Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
-            logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
+            eventLogger.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
 
             MessageBox.Show(String.Format("An Error has Occurred: {0}", ex.Message), "Copy Master Documents", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -372,10 +372,10 @@ Public Class FormCopy
             End If
             tvFrom.Nodes(0).Expand()
         Catch ex As Exception
-            Dim logTask As New EventLog
-            logTask.Source = "Application"
+            Dim eventLogger As New EventLog
+            eventLogger.Source = "Application"
             Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
-            logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
+            eventLogger.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
         End Try
     End Sub
 
@@ -388,10 +388,10 @@ Public Class FormCopy
 
             tvTo.Nodes(0).Expand()
         Catch ex As Exception
-            Dim logTask As New EventLog
-            logTask.Source = "Application"
+            Dim eventLogger As New EventLog
+            eventLogger.Source = "Application"
             Dim ErrMsg As String = String.Format("Exception: {0} " & vbCrLf & vbCrLf & "Stack: {1}", ex.Message, ex.StackTrace)
-            logTask.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
+            eventLogger.WriteEntry(ErrMsg, System.Diagnostics.EventLogEntryType.Error)
         End Try
     End Sub
 
@@ -418,7 +418,7 @@ Public Class FormCopy
     ''' Lazy loading for both trees. A node whose only child is the "FAKE" placeholder is filled on
     ''' first expand or select. The placeholder has no Tag, so the first check skips it.
     ''' </summary>
-    Private Sub SelectNode(eNode As TreeNode, ByRef fsource As TreeView)
+    Private Sub SelectNode(eNode As TreeNode, ByRef tree_ As TreeView)
         If eNode.Tag Is Nothing Then
             Return
         End If
@@ -442,7 +442,7 @@ Public Class FormCopy
                     Dim dirInfo As New DirectoryInfo(eNode.FullPath)
 
                     For Each dir As DirectoryInfo In dirInfo.GetDirectories()
-                        LoadTrees(dir.FullName, eNode, fsource)
+                        LoadTrees(dir.FullName, eNode, tree_)
                     Next
 
                     'catch expansion nodes

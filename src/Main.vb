@@ -294,7 +294,7 @@ Public Class Main
     Try
 
       Select Case (e.KeyChar)
-        Case Char.ConvertFromUtf32(13)
+        Case ControlChars.Cr
           Dim oNode As TreeNode = GetNode(txtPath.Text, Nothing)
 
           If oNode IsNot Nothing Then
